@@ -1,0 +1,7 @@
+#!/bin/bash
+# Starts the add-in in the host runner with the sample data of the stand-ins.
+set -euo pipefail
+cd "$(dirname "$0")"
+export MONO_IOMAP=all
+dotnet build stubs/OutlookHost/OutlookHost.csproj
+exec mono stubs/OutlookHost/bin/Debug/OutlookHost.exe "$@"
