@@ -296,6 +296,11 @@ Partial Public NotInheritable Class ThisAddIn
 
     End Sub
 
+    Private Sub ThisAddIn_Shutdown(ByVal sender As Object, ByVal e As System.EventArgs)
+        WriteLog("Enhanced EMM Add In shutting down")
+        WorksiteLogout()
+    End Sub
+
     Public Shared Sub UpdateMyFavourites()
         Dim objiManFavouritesFolder As IManFavoritesFolder
         Dim objiManFolder As IManFolder
