@@ -4,4 +4,5 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 dotnet build stubs/OutlookHost/OutlookHost.csproj
-exec mono stubs/OutlookHost/bin/Debug/OutlookHost.exe "$@"
+run=(mono stubs/OutlookHost/bin/Debug/OutlookHost.exe "$@")
+if [ -z "${DISPLAY:-}" ]; then exec xvfb-run -a "${run[@]}"; else exec "${run[@]}"; fi

@@ -265,7 +265,10 @@ Partial Public NotInheritable Class ThisAddIn
         oApp = Application
         oNS = oApp.GetNamespace("MAPI")
         regKey = Registry.CurrentUser.OpenSubKey(appreg, False)
-        ' Without the HKCU key, neither tree is built or loaded and both Show flags stay False.
+        ' The HKCU key is created on first start, so the trees are built with the default settings.
+        If regKey Is Nothing Then
+            regKey = EnhancedEMMRibbon.CreateCurrentUserRegKey(appreg)
+        End If
         If Not (regKey Is Nothing) Then
             tmpStr = regKey.GetValue("ShowSendMyFavourites", "Y")
             If String.Equals(tmpStr, "Y", StringComparison.CurrentCultureIgnoreCase) Then
