@@ -61,9 +61,10 @@ namespace OutlookHost
 
     public class ComposeWindow : Form
     {
-        private readonly Inspector inspector;
-        private readonly MailItem mail;
-        private readonly RibbonBase ribbon;
+        public readonly Inspector inspector;
+        public readonly MailItem mail;
+        public readonly RibbonBase ribbon;
+        public readonly Microsoft.Office.Tools.CustomTaskPane pane;
         private readonly FlowLayoutPanel ribbonPanel = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 40, Name = "ribbon" };
         private readonly Panel panePanel = new Panel { Dock = DockStyle.Right, Width = 300, Name = "pane" };
         public readonly TextBox To = new TextBox { Name = "To" }, CC = new TextBox { Name = "CC" }, Subject = new TextBox { Name = "Subject" };
@@ -75,6 +76,7 @@ namespace OutlookHost
             this.inspector = inspector;
             this.mail = mail;
             this.ribbon = ribbon;
+            this.pane = pane;
             Text = "Untitled - Message";
             Width = 1000;
             Height = 600;
