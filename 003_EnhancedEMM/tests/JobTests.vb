@@ -28,10 +28,10 @@ Public Class JobTests
     Public Sub RibbonLoadFollowsSettingsAndBuildsMenus()
         Dim w = Compose()
         Dim matters = CType(Control(w, "mnuMyMatters"), RibbonMenu).Items
-        Assert.Equal({"Acme Merger", "_Pensions"}, matters.Select(Function(c) CType(c, Object).Label).ToArray())
-        Assert.True(matters(0).Enabled)
-        Assert.Equal("Beta Pension", CType(CType(matters(1), RibbonMenu).Items(0), RibbonButton).Label)
-        Assert.False(CType(matters(1), RibbonMenu).Items(0).Enabled)
+        Assert.Equal({"_Pensions", "Acme Merger"}, matters.Select(Function(c) CType(c, Object).Label).ToArray())
+        Assert.True(matters(1).Enabled)
+        Assert.Equal("Beta Pension", CType(CType(matters(0), RibbonMenu).Items(0), RibbonButton).Label)
+        Assert.False(CType(matters(0), RibbonMenu).Items(0).Enabled)
         Assert.Equal({"Advice", "Beta Pension"}, CType(Control(w, "mnuMyFavourites"), RibbonMenu).Items.Select(Function(c) CType(c, Object).Label).ToArray())
         Assert.True(Control(w, "btnSendOnly").Visible)
         Assert.False(Control(w, "btnSendAsFiled").Visible)
@@ -87,7 +87,7 @@ Public Class JobTests
     <Fact>
     Public Sub SendToMyMattersFilesIntoTheWorkspaceEmailFolder()
         Dim w = Compose("client@example.com; old.box.LAW@dms.test")
-        Dim acme = CType(Control(w, "mnuMyMatters"), RibbonMenu).Items(0)
+        Dim acme = CType(Control(w, "mnuMyMatters"), RibbonMenu).Items.First(Function(c) CType(c, Object).Label = "Acme Merger")
         Assert.Contains("AboutBox1", Dialogs(Sub() CType(acme, RibbonButton).PerformClick()))
         Assert.Contains(w.mail, SentItems())
         Assert.Equal("client@example.com", w.mail.To)

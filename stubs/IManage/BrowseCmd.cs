@@ -54,11 +54,13 @@ namespace IMANEXT2Lib
                                     AddFolder(dbNode.Nodes, w);
                             }
                 tree.ExpandAll();
+                IManFolder selected = null;
+                tree.AfterSelect += (s, e) => selected = e.Node.Tag as IManFolder;
 
-                bool chosen = form.ShowDialog() == DialogResult.OK && tree.SelectedNode != null && tree.SelectedNode.Tag is IManFolder;
+                bool chosen = form.ShowDialog() == DialogResult.OK && selected != null;
                 context.Add("IManExt.Refresh", chosen);
                 if (chosen)
-                    context.Add("IManExt2.BrowseCmd.SelectedObjects", new object[] { tree.SelectedNode.Tag });
+                    context.Add("IManExt2.BrowseCmd.SelectedObjects", new object[] { selected });
             }
         }
 
