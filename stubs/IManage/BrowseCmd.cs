@@ -67,10 +67,10 @@ namespace IMANEXT2Lib
         private static System.Collections.Generic.IEnumerable<IManFolder> Workspaces(IManDatabase db)
         {
             var session = (Session)db.Session;
-            foreach (var el in session.Root.Elements("database"))
-                if (DmsData.Same((string)el.Attribute("name"), db.Name))
-                    foreach (var w in el.Elements("workspace"))
-                        yield return Folder.Wrap(session, w);
+            var el = session.DatabaseElement(db.Name);
+            if (el != null)
+                foreach (var w in el.Elements("workspace"))
+                    yield return Folder.Wrap(session, w);
         }
 
         private static void AddFolder(TreeNodeCollection nodes, IManFolder folder)

@@ -11,8 +11,8 @@ namespace IManage
     {
         private static readonly string[] Kinds = { "workspace", "folder", "category", "shortcut", "subscription" };
 
-        protected readonly Session session;
-        protected XElement el;
+        private readonly Session session;
+        private XElement el;
 
         private Folder(Session session, XElement el) { this.session = session; this.el = el; }
 
@@ -52,16 +52,18 @@ namespace IManage
         {
             get
             {
+                imObjectType type;
                 switch (Kind)
                 {
-                    case "workspace": return new ObjectTypeInfo { ObjectType = imObjectType.imWorkspace };
-                    case "category": return new ObjectTypeInfo { ObjectType = imObjectType.imCategory };
-                    case "shortcut": return new ObjectTypeInfo { ObjectType = imObjectType.imFolderShortcut };
+                    case "workspace": type = imObjectType.imWorkspace; break;
+                    case "category": type = imObjectType.imCategory; break;
+                    case "shortcut": type = imObjectType.imFolderShortcut; break;
                     case "subscription":
-                    case "matters": return new ObjectTypeInfo { ObjectType = imObjectType.imSubscriptionFolder };
-                    case "favorites": return new ObjectTypeInfo { ObjectType = imObjectType.imFavoritesFolder };
-                    default: return new ObjectTypeInfo { ObjectType = imObjectType.imFolder };
+                    case "matters": type = imObjectType.imSubscriptionFolder; break;
+                    case "favorites": type = imObjectType.imFavoritesFolder; break;
+                    default: type = imObjectType.imFolder; break;
                 }
+                return new ObjectTypeInfo { ObjectType = type };
             }
         }
 
@@ -100,8 +102,9 @@ namespace IManage
                 el = session.Root.Element(Kind) ?? el;
                 return;
             }
-            var db = DatabaseName;
-            el = session.Root.Descendants(el.Name).FirstOrDefault(e => (int?)e.Attribute("id") == FolderID && new Folder(session, e).DatabaseName == db) ?? el;
+            var db = Database;
+            var fresh = db == null ? null : (Folder)db.GetFolder(FolderID);
+            if (fresh != null) el = fresh.el;
         }
 
         public object GetAttributeValueByID(int attributeID) { return (string)el.Attribute("attr" + attributeID) ?? ""; }

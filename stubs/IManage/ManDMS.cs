@@ -111,6 +111,12 @@ namespace IManage
         public IEnumerator GetEnumerator() { return DatabaseList.GetEnumerator(); }
         internal Database FindDatabase(string name) { return DatabaseList.FirstOrDefault(d => DmsData.Same(d.Name, name)); }
 
+        /// <summary>The data file's element of the named database, or null.</summary>
+        internal XElement DatabaseElement(string name)
+        {
+            return Root.Elements("database").FirstOrDefault(d => DmsData.Same((string)d.Attribute("name"), name));
+        }
+
         public IManWorkArea WorkArea { get { Check(); return this; } }
         public IManFavoritesFolder FavoritesFolder { get { return (IManFavoritesFolder)Folder.Wrap(this, Root.Element("favorites")); } }
         public IManSubscriptionFolder SubscriptionFolder { get { return (IManSubscriptionFolder)Folder.Wrap(this, Root.Element("matters")); } }
@@ -121,7 +127,7 @@ namespace IManage
             var p = (FolderSearchParameters)parameters;
             foreach (string name in databases)
             {
-                var db = Root.Elements("database").FirstOrDefault(d => DmsData.Same((string)d.Attribute("name"), name));
+                var db = DatabaseElement(name);
                 if (db == null) continue;
                 found.AddRange(db.Descendants().Where(e => Folder.IsFolder(e) && p.Matches(e)).Select(e => Folder.Wrap(this, e)));
             }
@@ -144,7 +150,7 @@ namespace IManage
 
         public IManFolder GetFolder(int folderID)
         {
-            var db = session.Root.Elements("database").FirstOrDefault(d => DmsData.Same((string)d.Attribute("name"), Name));
+            var db = session.DatabaseElement(Name);
             var el = db == null ? null : db.Descendants().FirstOrDefault(e => Folder.IsFolder(e) && (int?)e.Attribute("id") == folderID);
             return el == null ? null : Folder.Wrap(session, el);
         }
