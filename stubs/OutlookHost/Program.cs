@@ -81,13 +81,13 @@ namespace OutlookHost
             Width = 1000;
             Height = 600;
 
-            var fields = new TableLayoutPanel { Dock = DockStyle.Top, Height = 90, ColumnCount = 2 };
+            var fields = new TableLayoutPanel { Dock = DockStyle.Top, AutoSize = true, ColumnCount = 2 };
             fields.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 70));
             fields.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100));
             var send = new Button { Text = "Send", Name = "Send" };
             send.Click += (s, e) => Act(() => mail.Send());
             fields.Controls.Add(send);
-            fields.Controls.Add(new Panel());
+            fields.Controls.Add(new Panel { Height = 0 });
             foreach (var box in new[] { To, CC, Subject })
             {
                 box.Dock = DockStyle.Fill;
