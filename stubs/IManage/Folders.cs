@@ -102,9 +102,8 @@ namespace IManage
                 el = session.Root.Element(Kind) ?? el;
                 return;
             }
-            var db = Database;
-            var fresh = db == null ? null : (Folder)db.GetFolder(FolderID);
-            if (fresh != null) el = fresh.el;
+            var db = DatabaseName;
+            el = session.Root.Descendants(el.Name).FirstOrDefault(e => (int?)e.Attribute("id") == FolderID && new Folder(session, e).DatabaseName == db) ?? el;
         }
 
         public object GetAttributeValueByID(int attributeID) { return (string)el.Attribute("attr" + attributeID) ?? ""; }
