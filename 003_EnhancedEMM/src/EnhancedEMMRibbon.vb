@@ -233,6 +233,7 @@ Public Class EnhancedEMMRibbon
             If String.Equals(strDisableExtension, "Y", StringComparison.CurrentCultureIgnoreCase) Then
                 ThisAddIn.WriteLog("EnhancedEMM disabled by registry setting")
                 Group1.Visible = False
+                appreg.Close()
                 ' Leaving here also skips menu building and auto refresh for this window.
                 Exit Sub
             Else
@@ -342,6 +343,7 @@ Public Class EnhancedEMMRibbon
                     mnuMyMatters.Visible = False
                 End If
             End If
+            appreg.Close()
         End If
         If ThisAddIn.ShowMyFavourites Then
             UpdateMyFavouritesMenuTreeView()
@@ -388,6 +390,7 @@ Public Class EnhancedEMMRibbon
                 Else
                     ThisAddIn.WriteLog("Auto refresh disabled")
                 End If
+                appreg.Close()
             End If
         End If
         appreg = Nothing
@@ -715,8 +718,11 @@ Public Class EnhancedEMMRibbon
                 ThisAddIn.WriteLog("Sending email (My Matter) : " & myMailItem.Subject)
                 myMailItem.Send()                                     'send mail
             Catch ex As Exception
-                ' The tag is cleared after a failed send so it is not left set for a later send.
+                ' The tag is cleared after a failed send so it is not left set for a later send,
+                ' and the user is told.
                 ThisAddIn.strFolderTag = ""
+                ThisAddIn.WriteLog(ex.StackTrace & ": " & ex.Message)
+                MsgBox(ex.Message)
             End Try
         End If
     End Sub
@@ -1047,6 +1053,7 @@ Public Class EnhancedEMMRibbon
             Dim stTrace As String = ex.StackTrace
             Dim msg As String = ex.Message
             ThisAddIn.WriteLog(stTrace & ": " & msg)
+            MsgBox(msg)
         End Try
 
         ' This sits in its own Try, so ForceFileOnSend is written even when Send failed.
@@ -1072,6 +1079,7 @@ Public Class EnhancedEMMRibbon
         If Not appreg Is Nothing Then
             appreg.SetValue("ForceFileOnSend", intValue)
             ThisAddIn.WriteLog("ForceFileOnSend registry key to " & intValue.ToString)
+            appreg.Close()
         End If
         Exit Sub
     End Sub
@@ -1203,6 +1211,7 @@ Public Class EnhancedEMMRibbon
                 Else
                     appreg.SetValue("FilingPaneState", 0)
                 End If
+                appreg.Close()
             End If
         End If
     End Sub
@@ -1475,6 +1484,7 @@ Public Class EnhancedEMMRibbon
             Dim stTrace As String = ex.StackTrace
             Dim msg As String = ex.Message
             ThisAddIn.WriteLog(stTrace & ": " & msg)
+            MsgBox(msg)
         End Try
 
         Try
@@ -1658,6 +1668,7 @@ Public Class EnhancedEMMRibbon
             ThisAddIn.WriteLog(stTrace & ": " & msg)
         End Try
 
+        If Not appreg Is Nothing Then appreg.Close()
         appreg = Nothing
         optionsform = Nothing
         Exit Sub

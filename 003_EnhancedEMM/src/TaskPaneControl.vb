@@ -126,8 +126,11 @@ Public Class TaskPaneControl
                             ThisAddIn.strFolderTag = trvNode.Tag
                             mailItem.Send()
                         Catch ex As Exception
-                            ' A failed send is only logged, and the user is not told.
+                            ' A failed send clears the tag, so it is not left set for a later
+                            ' send, and the user is told.
+                            ThisAddIn.strFolderTag = ""
                             ThisAddIn.WriteLog(ex.StackTrace & ": " & ex.Message)
+                            MsgBox(ex.Message)
                         End Try
                     End If
                 Case 0
@@ -138,7 +141,9 @@ Public Class TaskPaneControl
                             ThisAddIn.strFolderTag = trvNode.Tag
                             mailItem.Send()
                         Catch ex As Exception
+                            ThisAddIn.strFolderTag = ""
                             ThisAddIn.WriteLog(ex.StackTrace & ": " & ex.Message)
+                            MsgBox(ex.Message)
                         End Try
                     End If
                 Case Else

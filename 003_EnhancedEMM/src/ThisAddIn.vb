@@ -517,8 +517,10 @@ Partial Public NotInheritable Class ThisAddIn
                         End If
                     Case imObjectType.imCategory
                         ' At the top level, only workspace and folder shortcuts get nodes. Folder
-                        ' shortcuts are added only at the top level.
+                        ' shortcuts are added only at the top level. The children of a top-level
+                        ' category or folder then go to the top level of the tree.
                         If objNode Is Nothing Then
+                            newNode = Nothing
                         Else
                             newNode = objNode.Nodes.Add(nodecount.ToString, objiManFolder.Name, 2)
                             newNode.Tag = objiManFolder.ObjectID
@@ -527,10 +529,11 @@ Partial Public NotInheritable Class ThisAddIn
                         If objiManFolder.SubFolders.Count > 0 Then
                             ' RecurseFolders uses its tree argument only when newNode is Nothing.
                             ' Otherwise these children are added under newNode.
-                            RecurseFolders(trvMatters, objiManFolder, nodecount, newNode)
+                            RecurseFolders(trvFavourites, objiManFolder, nodecount, newNode)
                         End If
                     Case imObjectType.imFolder
                         If objNode Is Nothing Then
+                            newNode = Nothing
                         Else
 
                             newNode = objNode.Nodes.Add(nodecount.ToString, objiManFolder.Name, 3)
@@ -539,7 +542,7 @@ Partial Public NotInheritable Class ThisAddIn
                             newNode.SelectedImageIndex = 3
                         End If
                         If objiManFolder.SubFolders.Count > 0 Then
-                            RecurseFolders(trvMatters, objiManFolder, nodecount, newNode)
+                            RecurseFolders(trvFavourites, objiManFolder, nodecount, newNode)
                         End If
                 End Select
             Next
@@ -625,6 +628,7 @@ Partial Public NotInheritable Class ThisAddIn
                         End If
                     Case imObjectType.imCategory
                         If objNode Is Nothing Then
+                            newNode = Nothing
                         Else
                             newNode = objNode.Nodes.Add(nodecount.ToString, objiManFolder.Name, 2)
                             newNode.Tag = objiManFolder.ObjectID
@@ -635,6 +639,7 @@ Partial Public NotInheritable Class ThisAddIn
                         End If
                     Case imObjectType.imFolder
                         If objNode Is Nothing Then
+                            newNode = Nothing
                         Else
 
                             newNode = objNode.Nodes.Add(nodecount.ToString, objiManFolder.Name, 3)
@@ -720,6 +725,7 @@ Partial Public NotInheritable Class ThisAddIn
                 objRegKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Interwoven\Worksite\8.0\EMM", False)
                 If Not (objRegKey Is Nothing) Then
                     firmID = objRegKey.GetValue("FirmID", "IWOV")
+                    objRegKey.Close()
                 Else
                     firmID = "IWOV"
                 End If
@@ -734,6 +740,7 @@ Partial Public NotInheritable Class ThisAddIn
                     ' tag. When the value, the key or the read is missing, the database's own name
                     ' is used.
                     Dbname = objRegKey.GetValue(emailfolder.Database.Name, emailfolder.Database.Name)
+                    objRegKey.Close()
                 Else
                     Dbname = emailfolder.Database.Name
                 End If
@@ -745,6 +752,7 @@ Partial Public NotInheritable Class ThisAddIn
                 objRegKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Interwoven\WorkSite\8.0\EMM\Config", False)
                 If Not (objRegKey Is Nothing) Then
                     enableclientmattertagformat = objRegKey.GetValue("EnableClientMatterTagFormat", 0)
+                    objRegKey.Close()
                 Else
                     enableclientmattertagformat = 0
                 End If
@@ -1029,13 +1037,14 @@ Partial Public NotInheritable Class ThisAddIn
                 trv.ImageList = objImageList
 
                 ' Load the list of MyNode objects from the XML document.
-                Dim sr As New StreamReader(tnFile)
                 Dim myNodes As New List(Of MyNode)
                 Dim reader As New XmlSerializer(myNodes.GetType)
                 ' The serializer skips the EmailServer element that WriteEmailServer appends, so
-                ' the tree still loads from a file that carries the domain.
-                myNodes = reader.Deserialize(sr)
-                sr.Close()
+                ' the tree still loads from a file that carries the domain. The file is closed
+                ' even when it cannot be read.
+                Using sr As New StreamReader(tnFile)
+                    myNodes = reader.Deserialize(sr)
+                End Using
 
                 Dim treeNodes As List(Of TreeNode) = BuildTreeNodes(myNodes)
                 trv.Nodes.AddRange(treeNodes.ToArray)
@@ -1306,15 +1315,16 @@ Partial Public NotInheritable Class ThisAddIn
                 Else
                     WriteLog("bSendOnly is False")
                 End If
-                ' The shared tag is cleared after every mail item. A tag chosen for one message
-                ' therefore never carries over to the next send.
-                strFolderTag = ""
                 objregkey = Nothing
                 myMail = Nothing
             End If
         Catch ex As Exception
             EnhancedEMMRibbon.SendAndFileDialog(1)
             WriteLog(ex.StackTrace & ": " & ex.Message)
+        Finally
+            ' The shared tag is cleared after every item, sent or failed. A tag chosen for one
+            ' message therefore never carries over to the next send.
+            strFolderTag = ""
         End Try
     End Sub
 

@@ -28,11 +28,11 @@ Public Class JobTests
     Public Sub RibbonLoadFollowsSettingsAndBuildsMenus()
         Dim w = Compose()
         Dim matters = CType(Control(w, "mnuMyMatters"), RibbonMenu).Items
-        Assert.Equal({"_Pensions", "Acme Merger"}, matters.Select(Function(c) CType(c, Object).Label).ToArray())
+        Assert.Equal({"_Pensions", "Acme Merger", "Beta Pension"}, matters.Select(Function(c) CType(c, Object).Label).ToArray())
         Assert.True(matters(1).Enabled)
         Assert.Equal("Beta Pension", CType(CType(matters(0), RibbonMenu).Items(0), RibbonButton).Label)
         Assert.False(CType(matters(0), RibbonMenu).Items(0).Enabled)
-        Assert.Equal({"Advice", "Beta Pension"}, CType(Control(w, "mnuMyFavourites"), RibbonMenu).Items.Select(Function(c) CType(c, Object).Label).ToArray())
+        Assert.Equal({"Acme Merger", "Advice", "Beta Pension"}, CType(Control(w, "mnuMyFavourites"), RibbonMenu).Items.Select(Function(c) CType(c, Object).Label).ToArray())
         Assert.True(Control(w, "btnSendOnly").Visible)
         Assert.False(Control(w, "btnSendAsFiled").Visible)
         Assert.False(Control(w, "btnSendToFavourite").Enabled)
@@ -86,8 +86,11 @@ Public Class JobTests
 
     <Fact>
     Public Sub SendToMyMattersFilesIntoTheWorkspaceEmailFolder()
-        Dim w = Compose("client@example.com; old.box.LAW@dms.test")
+        Dim w = Compose("")
         Dim acme = CType(Control(w, "mnuMyMatters"), RibbonMenu).Items.First(Function(c) CType(c, Object).Label = "Acme Merger")
+        Assert.Equal(2, Dialogs(Sub() CType(acme, RibbonButton).PerformClick()).Count)
+        Assert.DoesNotContain(w.mail, SentItems())
+        w.mail.To = "client@example.com; old.box.LAW@dms.test"
         Assert.Contains("AboutBox1", Dialogs(Sub() CType(acme, RibbonButton).PerformClick()))
         Assert.Contains(w.mail, SentItems())
         Assert.Equal("client@example.com", w.mail.To)
@@ -206,6 +209,10 @@ Public Class JobTests
         Assert.False(send.Enabled)
         pane.trvMyMatters.SelectedNode = pane.trvMyMatters.Nodes.Cast(Of TreeNode).First(Function(n) n.Text = "Acme Merger")
         Assert.True(send.Enabled)
+        w.mail.To = ""
+        Assert.Equal(2, Dialogs(Sub() send.PerformClick()).Count)
+        Assert.Equal("", ThisAddIn.strFolderTag)
+        w.mail.To = "client@example.com"
         Assert.Contains("AboutBox1", Dialogs(Sub() send.PerformClick()))
         Assert.Contains(w.mail, SentItems())
         Assert.Equal("\\Acme Merger\E-mails", Prop(w.mail, "FilingLocation"))
