@@ -14,7 +14,7 @@ namespace LanbeTor
     /// ClassInterface 0 is ClassInterfaceType.None, so no class interface is generated and members
     /// are reached through the listed interfaces.
     /// </summary>
-    [ComImport, Guid("978EAAD2-92E2-11D3-80D7-00C04F610E2C"), TypeLibType((short) 2), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), ClassInterface((short) 0)]
+    [ComImport, Guid("978EAAD2-92E2-11D3-80D7-00C04F610E2C"), TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), ClassInterface(ClassInterfaceType.None)]
     public class SendDocUrlLinkCmdClass : ICommand, SendDocUrlLinkCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         /// <summary>

@@ -13,7 +13,7 @@ namespace LanbeTor
     /// ComSourceInterfaces takes a null-separated list of event interface names ended by a double
     /// null, which is why the string ends in \0\0.
     /// </summary>
-    [ComImport, ClassInterface(ClassInterfaceType.None), TypeLibType((short) 2), Guid("978EAAE4-92E2-11D3-80D7-00C04F610E2C"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
+    [ComImport, ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("978EAAE4-92E2-11D3-80D7-00C04F610E2C"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
     public class SendFolderURLLinkCmdClass : ICommand, SendFolderURLLinkCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x11)]

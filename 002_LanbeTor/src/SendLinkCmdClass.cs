@@ -8,11 +8,7 @@ namespace LanbeTor
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    /// <summary>
-    /// ClassInterface((short)0) equals ClassInterfaceType.None, and TypeLibType((short)2) equals
-    /// TypeLibTypeFlags.FCanCreate.
-    /// </summary>
-    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), TypeLibType((short) 2), ClassInterface((short) 0), Guid("F2833673-2410-41FC-A76C-EBFFA874F9D2")]
+    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), TypeLibType(TypeLibTypeFlags.FCanCreate), ClassInterface(ClassInterfaceType.None), Guid("F2833673-2410-41FC-A76C-EBFFA874F9D2")]
     public class SendLinkCmdClass : ICommand, SendLinkCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x11)]

@@ -8,7 +8,7 @@ namespace LanbeTor
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, ClassInterface(ClassInterfaceType.None), Guid("50A7AD70-1C74-41AD-815F-18064773FC56"), TypeLibType((short) 2), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
+    [ComImport, ClassInterface(ClassInterfaceType.None), Guid("50A7AD70-1C74-41AD-815F-18064773FC56"), TypeLibType(TypeLibTypeFlags.FCanCreate), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
     public class ShowWebViewCmdClass : ICommand, ShowWebViewCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         /// <summary>

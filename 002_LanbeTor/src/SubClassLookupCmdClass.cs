@@ -12,7 +12,7 @@ namespace LanbeTor
     /// Events from _ICommandEvents surface as .NET events through _ICommandEvents_Event.
     /// Subscribing hooks a sink onto the COM object's connection point.
     /// </summary>
-    [ComImport, ClassInterface(ClassInterfaceType.None), Guid("C985EC32-7A82-11D2-A6E4-0060083A942D"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), TypeLibType((short) 2)]
+    [ComImport, ClassInterface(ClassInterfaceType.None), Guid("C985EC32-7A82-11D2-A6E4-0060083A942D"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class SubClassLookupCmdClass : ICommand, SubClassLookupCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         [DispId(0x11), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]

@@ -13,7 +13,7 @@ namespace LanbeTor
     /// No class interface is generated (ClassInterfaceType.None), so members are reached through
     /// the implemented interfaces. The TypeLibType value 2 is FCanCreate.
     /// </summary>
-    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), Guid("C86A9758-0499-11D3-AD2A-00C04F6803D0"), ClassInterface(ClassInterfaceType.None), TypeLibType((short) 2)]
+    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), Guid("C86A9758-0499-11D3-AD2A-00C04F6803D0"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class SynchronizeCmdClass : ICommand, SynchronizeCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         /// <summary>

@@ -8,7 +8,7 @@ namespace LanbeTor
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, ComSourceInterfaces("LanbeTor._ISynchronizeDlgEvents\0\0"), ClassInterface(ClassInterfaceType.None), TypeLibType((short) 2), Guid("C86A9757-0499-11D3-AD2A-00C04F6803D0")]
+    [ComImport, ComSourceInterfaces("LanbeTor._ISynchronizeDlgEvents\0\0"), ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("C86A9757-0499-11D3-AD2A-00C04F6803D0")]
     public class SynchronizeDlgClass : ISynchronizeDlg, SynchronizeDlg, _ISynchronizeDlgEvents_Event, INRTHelp
     {
         /// <summary>

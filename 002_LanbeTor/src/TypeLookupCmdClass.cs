@@ -12,7 +12,7 @@ namespace LanbeTor
     /// The ComSourceInterfaces string is null-separated and ends with a double null, as the
     /// attribute expects.
     /// </summary>
-    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), ClassInterface(ClassInterfaceType.None), Guid("C985EC34-7A82-11D2-A6E4-0060083A942D"), TypeLibType((short) 2)]
+    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), ClassInterface(ClassInterfaceType.None), Guid("C985EC34-7A82-11D2-A6E4-0060083A942D"), TypeLibType(TypeLibTypeFlags.FCanCreate)]
     public class TypeLookupCmdClass : ICommand, TypeLookupCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         /// <summary>

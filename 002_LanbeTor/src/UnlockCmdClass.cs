@@ -9,7 +9,7 @@ namespace LanbeTor
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, ClassInterface(ClassInterfaceType.None), TypeLibType((short) 2), Guid("CB019562-4D9C-11D2-A6E0-0060083A942D"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
+    [ComImport, ClassInterface(ClassInterfaceType.None), TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("CB019562-4D9C-11D2-A6E0-0060083A942D"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
     public class UnlockCmdClass : ICommand, UnlockCmd, _ICommandEvents_Event, ICommand2
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x11)]

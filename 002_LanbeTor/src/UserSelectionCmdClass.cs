@@ -13,7 +13,7 @@ namespace LanbeTor
     /// Both numeric arguments are enum values written as numbers: 2 is TypeLibTypeFlags.FCanCreate
     /// and the ClassInterfaceType is None.
     /// </summary>
-    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), TypeLibType((short) 2), Guid("1CB4BA40-53EE-11D2-A6E2-0060083A942D"), ClassInterface(ClassInterfaceType.None)]
+    [ComImport, ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("1CB4BA40-53EE-11D2-A6E2-0060083A942D"), ClassInterface(ClassInterfaceType.None)]
     public class UserSelectionCmdClass : ICommand, UserSelectionCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x11)]

@@ -13,7 +13,7 @@ namespace LanbeTor
     /// With ClassInterfaceType.None the class exposes no interface of its own, so its methods are
     /// reached through casts to ICommand, ICommand2 or ICommandCPSink.
     /// </summary>
-    [ComImport, TypeLibType((short) 2), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), Guid("5AECD6FC-7FE5-11D2-A6E4-0060083A942D")]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0"), Guid("5AECD6FC-7FE5-11D2-A6E4-0060083A942D")]
     public class UsrGrpSecurityCmdClass : ICommand, UsrGrpSecurityCmd, _ICommandEvents_Event, ICommand2, ICommandCPSink
     {
         [DispId(0x11), MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime)]

@@ -8,7 +8,7 @@ namespace LanbeTor
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, TypeLibType((short) 2), Guid("5AECD6FA-7FE5-11D2-A6E4-0060083A942D"), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("LanbeTor._IUsrGrpSecurityDlgEvents\0\0")]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate), Guid("5AECD6FA-7FE5-11D2-A6E4-0060083A942D"), ClassInterface(ClassInterfaceType.None), ComSourceInterfaces("LanbeTor._IUsrGrpSecurityDlgEvents\0\0")]
     public class UsrGrpSecurityDlgClass : IUsrGrpSecurityDlg, UsrGrpSecurityDlg, _IUsrGrpSecurityDlgEvents_Event, INRTHelp
     {
         /// <summary>

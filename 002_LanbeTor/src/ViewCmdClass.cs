@@ -9,7 +9,7 @@ namespace LanbeTor
     using System.Runtime.CompilerServices;
     using System.Runtime.InteropServices;
 
-    [ComImport, TypeLibType((short) 2), ClassInterface(ClassInterfaceType.None), Guid("7B41CDBA-4F1F-11D2-A6E1-0060083A942D"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
+    [ComImport, TypeLibType(TypeLibTypeFlags.FCanCreate), ClassInterface(ClassInterfaceType.None), Guid("7B41CDBA-4F1F-11D2-A6E1-0060083A942D"), ComSourceInterfaces("LanbeTor._ICommandEvents\0\0")]
     public class ViewCmdClass : ICommand, ViewCmd, _ICommandEvents_Event, ICommand2
     {
         [MethodImpl(MethodImplOptions.InternalCall, MethodCodeType=MethodCodeType.Runtime), DispId(0x11)]
