@@ -555,7 +555,7 @@ Public Class EnhancedEMMRibbon
 
             For Each objiManageFolder In objiManageFolders
                 Select Case objiManageFolder.ObjectType.ObjectType
-                    Case CType(55, IManage.imObjectType) ' shortcut
+                    Case IManage.imObjectType.imFolderShortcut
                         objShortcut = objiManageFolder
                         objiManagefolder2 = objShortcut.Resolve()
                         If Not objiManagefolder2 Is Nothing Then
@@ -610,7 +610,7 @@ Public Class EnhancedEMMRibbon
                     MySubMenu.Image = My.Resources.category
                     AddCategoryMenu(objiManageFolder, MySubMenu)
 
-                Case CType(55, IManage.imObjectType) ' shortcut
+                Case IManage.imObjectType.imFolderShortcut
                     objShortcut = objiManageFolder
                     objiManagefolder2 = objShortcut.Resolve()
                     If Not objiManagefolder2 Is Nothing Then

@@ -1,5 +1,5 @@
 // Stand-in for the document-management client library: the enumerations that the add-in and the
-// declaration libraries name. The numbers the add-in writes (32, 55, 120, 141) keep their values.
+// declaration libraries name. The numbers the add-in names (32, 55, 120, 141) keep their values.
 namespace IManage
 {
     public enum imObjectType
