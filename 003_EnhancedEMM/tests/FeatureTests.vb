@@ -1,8 +1,8 @@
 Imports Microsoft.Office.Tools.Ribbon
 Imports EnhancedEMM
 
-''' <summary>One test a job of the add-in, through the host runner's start.</summary>
-Public Class JobTests
+''' <summary>One test for each feature of the add-in, through the host runner's start.</summary>
+Public Class FeatureTests
     Inherits AddInTest
 
     Private Const AcmeAddress As String = "acme.mail.LAW@dms.test"

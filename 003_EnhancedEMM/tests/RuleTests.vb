@@ -1,6 +1,6 @@
 Imports EnhancedEMM
 
-''' <summary>The rules and error paths that the jobs rest on.</summary>
+''' <summary>The rules and error paths that the features rest on.</summary>
 Public Class RuleTests
     Inherits AddInTest
 
