@@ -62,7 +62,6 @@ Public Class TaskPaneControl
                 '
                 Me.trvMyMatters.Nodes.Clear()
                 For Each objTreeNode In trv.Nodes
-                    cloneTreeNode = New TreeNode()
                     ' Clone copies the child nodes too, but only top-level nodes are recoloured
                     ' here.
                     cloneTreeNode = objTreeNode.Clone()
